@@ -1,7 +1,7 @@
 Partial Public Class OEUpdtCRV
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdsav_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdsav_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSav.Click
         '=========================================================================
         '   purpose: to save the data which is displayed on the form in database
         '=========================================================================
@@ -195,7 +195,7 @@ Partial Public Class OEUpdtCRV
             Call ActiForm()
         End If
     End Sub
-    Private Sub cmdrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRev.Click
         '=========================================================================
         '   purpose: to reverse back the changes in the data which is displayed 
         '            on the form. 
@@ -206,7 +206,7 @@ Partial Public Class OEUpdtCRV
         AddMode = Nothing
         Call InitReco() 'display the original data back
     End Sub
-    Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFind.Click
         '=========================================================================
         '   purpose: to find a particular record.
         '            All the existing records are shown in a popup window.
@@ -223,14 +223,14 @@ Partial Public Class OEUpdtCRV
         AddMode = Nothing
         Call InitReco()
     End Sub
-    Private Sub h_corrcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_corrcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_corrcode.Click
         ' Account lookups open only while the form is in entry mode (AddMode of 1 or more).
         If AddMode >= 1 Then
             corrcode.Text = HelpShow("acctcode", Me.Name, corrcode.Text, "acctcode", brancode.Text, "")
             corrcode.Focus()
         End If
     End Sub
-    Private Sub corrcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub corrcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles corrcode.KeyDown
         If AddMode >= 1 Then
             ' F2 opens the same lookup as the help button.
             If e.KeyCode = Keys.F2 Then
@@ -239,7 +239,7 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub corrcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub corrcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles corrcode.LostFocus
         'validate the correspondent code
         Dim d As DataTable
         ' Here the party code is checked only in entry mode, unlike the collection codes below,
@@ -265,13 +265,13 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub h_cashcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_cashcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_cashcode.Click
         If AddMode >= 1 Then
             cashcode.Text = HelpShow("acctcode", Me.Name, cashcode.Text, "acctcode", brancode.Text, "")
             cashcode.Focus()
         End If
     End Sub
-    Private Sub cashcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cashcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cashcode.KeyDown
         If AddMode >= 1 Then
             If e.KeyCode = Keys.F2 Then
                 cashcode.Text = HelpShow("acctcode", Me.Name, cashcode.Text, "acctcode", brancode.Text, "")
@@ -279,7 +279,7 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub cashcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cashcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cashcode.LostFocus
         'validate the correspondent code
         Dim d As DataTable
         ' The lookup runs in any mode, but the warning appears only in entry mode.
@@ -299,13 +299,13 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub h_cheqcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_cheqcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_cheqcode.Click
         If AddMode >= 1 Then
             cheqcode.Text = HelpShow("acctcode", Me.Name, cheqcode.Text, "acctcode", brancode.Text, "")
             cheqcode.Focus()
         End If
     End Sub
-    Private Sub cheqcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cheqcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cheqcode.KeyDown
         If AddMode >= 1 Then
             If e.KeyCode = Keys.F2 Then
                 cheqcode.Text = HelpShow("acctcode", Me.Name, cheqcode.Text, "acctcode", brancode.Text, "")
@@ -313,7 +313,7 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub cheqcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cheqcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cheqcode.LostFocus
         'validate the correspondent code
         Dim d As DataTable
         If Len(Trim(cheqcode.Text)) <> 0 Then
@@ -331,13 +331,13 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub h_cardcd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_cardcd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_cardcd.Click
         If AddMode >= 1 Then
             cardcd.Text = HelpShow("acctcode", Me.Name, cardcd.Text, "acctcode", brancode.Text, "")
             cardcd.Focus()
         End If
     End Sub
-    Private Sub cardcd_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cardcd_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cardcd.KeyDown
         If AddMode >= 1 Then
             If e.KeyCode = Keys.F2 Then
                 cardcd.Text = HelpShow("acctcode", Me.Name, cardcd.Text, "acctcode", brancode.Text, "")
@@ -345,7 +345,7 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub cardcd_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cardcd_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cardcd.LostFocus
         'validate the correspondent code
         Dim d As DataTable
         If Len(Trim(cardcd.Text)) <> 0 Then
@@ -363,13 +363,13 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub h_onlinecode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_onlinecode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_onlinecode.Click
         If AddMode >= 1 Then
             onlinecode.Text = HelpShow("acctcode", Me.Name, onlinecode.Text, "acctcode", brancode.Text, "")
             onlinecode.Focus()
         End If
     End Sub
-    Private Sub onlinecode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub onlinecode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles onlinecode.KeyDown
         If AddMode >= 1 Then
             If e.KeyCode = Keys.F2 Then
                 onlinecode.Text = HelpShow("acctcode", Me.Name, onlinecode.Text, "acctcode", brancode.Text, "")
@@ -377,7 +377,7 @@ Partial Public Class OEUpdtCRV
             End If
         End If
     End Sub
-    Private Sub onlinecode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub onlinecode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles onlinecode.LostFocus
         'validate the correspondent code
         Dim d As DataTable
         If Len(Trim(onlinecode.Text)) <> 0 Then

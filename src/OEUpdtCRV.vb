@@ -99,7 +99,7 @@ Partial Public Class OEUpdtCRV
             ElseIf Not Len(Trim(docno.Text)) = 0 Then
                 ' Nothing is read unless a document number has been entered.
                 mQuery = "select a.* "
-                mQuery += "from OEMast a "
+                mQuery += "from OEMast" & sYearTag & " a "
                 ' Val gives 0 for a non-numeric branch, and "12A" gives 12.
                 mQuery += "where a.brancode=" & Val(brancode.Text) & " "
                 mQuery += "and a.doctype='" & MySqlHelper.EscapeString(Trim(doctype.Text)) & "' and a.docno='" & MySqlHelper.EscapeString(Trim(docno.Text)) & "' "
@@ -231,7 +231,7 @@ Partial Public Class OEUpdtCRV
         End If
     End Sub
 
-    Private Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNew.Click
         Me.TabControl1.SelectedTab = TabPage1
 
         ' A new record is started only from browse mode. Pressing it again while editing does
@@ -246,7 +246,7 @@ Partial Public Class OEUpdtCRV
 
     End Sub
 
-    Private Sub cmdEdt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdEdt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEdt.Click
         Me.TabControl1.SelectedTab = TabPage1
         ' CurRec is kept, so the loaded record is edited in place. ActiForm only unlocks fields
         ' and does not reload them.
@@ -254,8 +254,9 @@ Partial Public Class OEUpdtCRV
         Call ActiForm()
     End Sub
 
-    Private Sub cmdDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDel.Click
         Me.TabControl1.SelectedTab = TabPage1
+        misErrors = VariantType.Empty
 
         If AddMode = VariantType.Empty Then
 
@@ -273,8 +274,6 @@ Partial Public Class OEUpdtCRV
                 opt = MsgBox("Cannot delete transactions in Posted Period", MsgBoxStyle.OkOnly, "WARNING")
                 misErrors += 1
             End If
-            ' The count is checked here and not right after the posted-period test, so an error
-            ' already counted also stops the cancellation.
             If misErrors > 0 Then
                 Exit Sub
             End If
@@ -302,12 +301,122 @@ Partial Public Class OEUpdtCRV
 
                 opt = MsgBox("Document Cancelled Seccessfully!")
                 refdocno.Text = ""
-                ' The screen goes back to browse mode with no record loaded.
+                ' The screen goes back to browse mode, and InitReco loads the cancelled record again
+                ' by its number.
                 AddMode = VariantType.Empty
                 CurRec = VariantType.Empty
                 Call InitReco()
             End If
         End If
+    End Sub
+
+    Private Sub OEUpdtCRV_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim tRights As DataTable
+        doctype.Text = "CRV"
+        refdoctype.Text = "CSL"
+        brancode.Text = sBranCode
+        mCurrDate = Today
+        ' A user without a rights row for this form may only browse.
+        tRights = getdata(dsnCompType, dsnCompStr, "select * from userrights where userid=@p0 and formname=@p1", sUserId, Me.Name)
+        If tRights.Rows.Count >= 1 Then
+            AlowAdd = Val(tRights.Rows(0)("alowadd")) > 0
+            AlowEdt = Val(tRights.Rows(0)("alowedt")) > 0
+            AlowDel = Val(tRights.Rows(0)("alowdel")) > 0
+            AlowPrnt = Val(tRights.Rows(0)("alowprnt")) > 0
+        End If
+        AddMode = VariantType.Empty
+        Call InitReco()
+    End Sub
+
+    Private Sub InitReco()
+        ' In browse mode the record pointer follows the stored record whose number is on screen.
+        If AddMode = VariantType.Empty Then
+            CurRec = IIf(check_tranexist(dsnCompType, dsnCompStr, "OEMast" & sYearTag, "brancode=@p0 and doctype=@p1 and docno=@p2", Val(brancode.Text), Trim(doctype.Text), Trim(docno.Text)), vbNull, VariantType.Empty)
+        End If
+        Call RefrForm()
+        Call ActiForm()
+    End Sub
+
+    Private Sub refr_refdocno()
+        ' The amount of the invoice, 0 when there is none.
+        mQuery = "select vochamnt from glmast" & sYearTag & " where brancode=@p0 and vochtype=@p1 and vochno=@p2"
+        invcbal.Text = Val(getitem(dsnCompType, dsnCompStr, mQuery, Val(brancode.Text), Trim(refdoctype.Text), Trim(refdocno.Text)))
+    End Sub
+
+    Private Sub RefrTotal()
+        tcollamnt.Text = Val(collcash.Text) + Val(collcheq.Text) + Val(collcard.Text) + Val(collonline.Text)
+        invcbalance.Text = Val(invcbal.Text) - Val(tcollamnt.Text)
+    End Sub
+
+    Private Sub h_refdocno_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_refdocno.Click
+        If AddMode >= 1 Then
+            refdocno.Text = HelpShow("refdocno", Me.Name, refdoctype.Text, "vochno", brancode.Text, "")
+            Call refdocno_LostFocus(sender, e)
+            refdocno.Focus()
+        End If
+    End Sub
+
+    Private Sub refdocno_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles refdocno.LostFocus
+        Call refr_refdocno()
+        Call RefrTotal()
+    End Sub
+
+    Private Sub collamnt_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles collcash.LostFocus, collcheq.LostFocus, collcard.LostFocus, collonline.LostFocus
+        Call RefrTotal()
+    End Sub
+
+    Private Sub cmdPrevNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrev.Click, cmdNext.Click
+        Dim mdocno As String
+        ' The stored receipt just before or after this number, of the same branch and type.
+        mQuery = IIf(sender Is cmdPrev, "select max(docno) from OEMast" & sYearTag & " where docno<@p2", "select min(docno) from OEMast" & sYearTag & " where docno>@p2")
+        mdocno = getitem(dsnCompType, dsnCompStr, mQuery & " and brancode=@p0 and doctype=@p1", Val(brancode.Text), Trim(doctype.Text), Trim(docno.Text))
+        If Len(mdocno) = 0 Then Exit Sub
+        docno.Text = mdocno
+        AddMode = VariantType.Empty
+        Call InitReco()
+    End Sub
+
+    Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
+        ' A new receipt that keeps the fields of the loaded one.
+        AddMode = VariantType.Null
+        CurRec = VariantType.Empty
+        docno.Text = "**NEW**"
+        docdate.Value = mCurrDate
+        isCancel.Visible = False
+        Call ActiForm()
+    End Sub
+
+    Private Sub cmdPrnt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrnt.Click
+        Dim doc As New Printing.PrintDocument
+        AddHandler doc.PrintPage, AddressOf PrintReceipt
+        Using dlg As New PrintPreviewDialog With {.Document = doc}
+            dlg.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub PrintReceipt(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
+        Dim sText As String = "Cash Receipt Voucher " & docno.Text & "    Date " & Format(docdate.Value, "dd/MM/yyyy") & vbCrLf & vbCrLf
+        sText += "Party: " & corrcode.Text & " " & corrdesc.Text & vbCrLf
+        sText += "Invoice: " & refdoctype.Text & " " & refdocno.Text & "    Amount " & invcbal.Text & vbCrLf & vbCrLf
+        sText += "Cash: " & cashcode.Text & "    " & collcash.Text & vbCrLf
+        sText += "Cheque: " & cheqcode.Text & "    " & collcheq.Text & "    " & cheqno.Text & " " & cheqbank.Text & vbCrLf
+        sText += "Card: " & cardcd.Text & "    " & collcard.Text & "    " & cardno.Text & " " & cardbank.Text & vbCrLf
+        sText += "Online: " & onlinecode.Text & "    " & collonline.Text & "    " & onlinerefno.Text & " " & onlinebank.Text & vbCrLf & vbCrLf
+        sText += "Total Collected: " & tcollamnt.Text
+        e.Graphics.DrawString(sText, Me.Font, Brushes.Black, e.MarginBounds.Location)
+    End Sub
+
+    Private Sub cmdSwBranch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSwBranch.Click
+        Dim mbrancode As String = Trim(InputBox("Branch Code", "Switch Branch", brancode.Text))
+        If Len(mbrancode) = 0 Then Exit Sub
+        brancode.Text = mbrancode
+        docno.Text = ""
+        AddMode = VariantType.Empty
+        Call InitReco()
+    End Sub
+
+    Private Sub cmdExt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExt.Click
+        Me.Close()
     End Sub
 
 End Class
