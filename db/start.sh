@@ -4,7 +4,7 @@
 here=$(cd "$(dirname "$0")" && pwd)
 data=/var/tmp/oeupdtcrv-db
 if ! mysqladmin --socket=$data.sock ping >/dev/null 2>&1; then
-  [ -d $data/mysql ] || mysql_install_db --datadir=$data --user=root >/dev/null
+  [ -d $data/mysql ] || mysql_install_db --datadir=$data --user=root >/dev/null 2>&1
   mysqld --no-defaults --user=root --datadir=$data --socket=$data.sock --port=3306 --bind-address=127.0.0.1 >$data.log 2>&1 &
   for i in $(seq 30); do mysqladmin --socket=$data.sock ping >/dev/null 2>&1 && break; sleep 1; done
 fi
