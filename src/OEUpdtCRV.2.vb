@@ -102,7 +102,7 @@ Partial Public Class OEUpdtCRV
             mQuery = "Insert Into OEMast" & sYearTag & "(brancode,doctype,docno,iscancel,cancuser,cancdttm,entruser,entrdttm) "
             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(doctype.Text, "'", "''") & "',"
             mQuery = mQuery & "'" & Replace(docno.Text, "'", "''") & "',"
-            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery) 'execute the cmd and returns error message if fails
             If Len(Trim(mErrMessage)) <= 0 Then 'no error means record has been inserted
@@ -146,7 +146,7 @@ Partial Public Class OEUpdtCRV
             ' again.
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
-            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' where "
+            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' where "
             mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and doctype='" & Trim(Replace(doctype.Text, "'", "''")) & "' "
             mQuery = mQuery & "and docno='" & Trim(Replace(docno.Text, "'", "''")) & "' "
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery) 'execute the cmd and returns error message if fails  
