@@ -370,7 +370,7 @@ Partial Public Class OEUpdtCRV
         ' The stored receipt just before or after this number, of the same branch and type.
         mQuery = IIf(sender Is cmdPrev, "select max(docno) from OEMast" & sYearTag & " where docno<@p2", "select min(docno) from OEMast" & sYearTag & " where docno>@p2")
         mdocno = getitem(dsnCompType, dsnCompStr, mQuery & " and brancode=@p0 and doctype=@p1", Val(brancode.Text), Trim(doctype.Text), Trim(docno.Text))
-        If Len(mdocno) = 0 Then Exit Sub
+        If Len(Trim(mdocno)) = 0 Then Exit Sub
         docno.Text = mdocno
         AddMode = VariantType.Empty
         Call InitReco()
@@ -407,9 +407,9 @@ Partial Public Class OEUpdtCRV
     End Sub
 
     Private Sub cmdSwBranch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSwBranch.Click
-        Dim mbrancode As String = Trim(InputBox("Branch Code", "Switch Branch", brancode.Text))
-        If Len(mbrancode) = 0 Then Exit Sub
-        brancode.Text = mbrancode
+        Dim mbrancode As String = InputBox("Branch Code", "Switch Branch", brancode.Text)
+        If Len(Trim(mbrancode)) = 0 Then Exit Sub
+        brancode.Text = Trim(mbrancode)
         docno.Text = ""
         AddMode = VariantType.Empty
         Call InitReco()
