@@ -173,6 +173,8 @@ Partial Public Class OEUpdtCRV
             mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & Trim(Replace(refdoctype.Text, "'", "''")) & "' "
             mQuery = mQuery & "and vochno='" & Trim(Replace(refdocno.Text, "'", "''")) & "' "
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery) 'execute the cmd and returns error message if fails
+        End If
+        If Len(Trim(mErrMessage)) <= 0 Then
             ' Collection postings of the referenced invoice of type CSL_CASH, CSL_CHEQ, CSL_CARD
             ' and CSL_ONLINE are marked cancelled on every save.
             mQuery = "Update gltranlink" & sYearTag & " Set iscancel=1 where "
@@ -180,7 +182,7 @@ Partial Public Class OEUpdtCRV
             mQuery = mQuery & "and vochno='" & Trim(Replace(refdocno.Text, "'", "''")) & "' and trantype is not null and trantype in('CSL_CASH','CSL_CHEQ','CSL_CARD','CSL_ONLINE') "
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery) 'execute the cmd and returns error message if fails
         End If
-        ' Only the message from the last statement run reaches this check.
+        ' The message of the first statement that failed reaches this check.
         If Len(Trim(mErrMessage)) > 0 Then
             misErrors = misErrors + 1
             txtMessage.Text = mErrMessage

@@ -291,7 +291,7 @@ Partial Public Class OEUpdtCRV
                 mQuery += "brancode=" & Val(brancode.Text) & " and doctype='" & MySqlHelper.EscapeString(doctype.Text) & "' and docno='" & MySqlHelper.EscapeString(docno.Text) & "' "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
 
-                Call ADGLLink.RemoveGLLink(brancode.Text, doctype.Text, docno.Text)
+                If Len(Trim(mErrMessage)) <= 0 Then Call ADGLLink.RemoveGLLink(brancode.Text, doctype.Text, docno.Text)
                 If Len(Trim(mErrMessage)) > 0 Then
                     misErrors += 1
                     txtMessage.Text = mErrMessage

@@ -113,6 +113,14 @@ Public Class SaveTests
         Assert.Equal("3 1200.00 1200.00", Item("select concat_ws(' ',count(*),sum(dramnt),sum(cramnt)) from gltranlink where vochtype='CRV'"))
     End Sub
 
+    <Fact> Sub AFailedInvoiceUpdateIsReportedAndLeavesTheInvoicesPostings()
+        Dim f = OpenForm()
+        Using Hold("glmast")
+            Assert.StartsWith("Saving Failed", SaveNew(f, "1000").Single())
+        End Using
+        Assert.Equal("0", Item("select sum(iscancel) from gltranlink where vochno='CSL0001'"))
+    End Sub
+
     <Fact> Sub EachCheckRefusesWithItsMessageAndSavesNothing()
         Dim f = OpenForm()
         f.cmdNew.PerformClick()
@@ -136,6 +144,9 @@ Public Class CancelTests
         Dim f = OpenForm()
         SaveNew(f, "1000")
         Assert.Equal({"Are You Sure, Cancel this document ?"}, Answer(AddressOf f.cmdDel.PerformClick, No))
+        Using Hold("OEMast")
+            Assert.StartsWith("Cancellation Failed", Answer(AddressOf f.cmdDel.PerformClick, Yes, Ok).Last())
+        End Using
         Assert.Equal("0 3", Item("select concat_ws(' ',iscancel,(select count(*) from gltranlink where vochtype='CRV')) from OEMast"))
         Assert.Equal({"Are You Sure, Cancel this document ?", "Document Cancelled Seccessfully!"}, Answer(AddressOf f.cmdDel.PerformClick, Yes, Ok))
         Assert.Equal("1 ADMIN 0", Item("select concat_ws(' ',iscancel,cancuser,(select count(*) from gltranlink where vochtype='CRV')) from OEMast where cancdttm<>''"))

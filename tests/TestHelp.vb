@@ -68,6 +68,17 @@ Module TestHelp
         Return Answer(AddressOf f.cmdSav.PerformClick)
     End Function
 
+    ' Another session that keeps the rows of table locked until it is disposed. The form's
+    ' statements, all on one pooled connection, wait 1 second for them and then fail.
+    Function Hold(ByVal table As String) As MySqlConnection
+        Dim other As New MySqlConnection(dsnCompStr & ";Pooling=false")
+        other.Open()
+        Call New MySqlCommand("start transaction; select * from " & table & " for update", other).ExecuteNonQuery()
+        dsnCompStr &= ";Max Pool Size=1"
+        Assert.Equal("", exec_sql(dsnCompType, dsnCompStr, "set session innodb_lock_wait_timeout=1"))
+        Return other
+    End Function
+
     Function Item(ByVal query As String, ByVal ParamArray values() As Object) As String
         Return getitem(dsnCompType, dsnCompStr, query, values)
     End Function
