@@ -77,9 +77,11 @@ Partial Public Class OEUpdtCRV
             collcash.Text = 0
             cheqcode.Text = ""
             cheqno.Text = ""
+            cheqbank.Text = ""
             collcheq.Text = 0
             cardcd.Text = ""
             cardno.Text = ""
+            cardbank.Text = ""
             collcard.Text = 0
             onlinecode.Text = ""
             onlinerefno.Text = ""

@@ -16,10 +16,13 @@ Public Class BrowseTests
 
     <Fact> Sub NewIsBlankWithTodayAndUnlocked()
         Dim f = OpenForm()
+        AddReceipt("261200001", Today)
+        Assert.Equal("", exec_sql(dsnCompType, dsnCompStr, "update OEMast set cheqbank='City Bank',cardbank='Gulf Bank'"))
+        f.cmdNext.PerformClick()
         f.cmdNew.PerformClick()
         Assert.Equal("**NEW**", f.docno.Text)
         Assert.Equal(Today, f.docdate.Value.Date)
-        Assert.Equal("", f.corrcode.Text)
+        Assert.Equal("||", String.Join("|", f.corrcode.Text, f.cheqbank.Text, f.cardbank.Text))
         Assert.False(f.corrcode.ReadOnly OrElse f.collcash.ReadOnly OrElse f.refdocno.ReadOnly)
         Assert.True(f.cmdSav.Enabled AndAlso f.h_corrcode.Enabled)
     End Sub
