@@ -42,6 +42,20 @@ Public Class BrowseTests
         Assert.True(f.collcash.ReadOnly)
         Assert.True(f.cmdEdt.Enabled)
     End Sub
+
+    <Fact> Sub AYearTaggedSetupBrowsesItsOwnTables()
+        Dim f = OpenForm()
+        AddReceipt("261200001", Today)
+        For Each table In {"OEMast", "glmast", "glaccts"}
+            Assert.Equal("", exec_sql(dsnCompType, dsnCompStr, "drop table if exists " & table & "26; create table " & table & "26 as select * from " & table))
+        Next
+        Assert.Equal("", exec_sql(dsnCompType, dsnCompStr, "update OEMast26 set corrcode='2002'"))
+        sYearTag = "26"
+        f = New OEUpdtCRV
+        f.Show()
+        f.cmdNext.PerformClick()
+        Assert.Equal("2002", f.corrcode.Text)
+    End Sub
 End Class
 
 Public Class LookupTests
@@ -101,6 +115,7 @@ Public Class SaveTests
         Assert.Equal("CRV_CASH 1001 1000.00 0.00|CRV_CARD 1003 500.00 0.00|CRV 2001 0.00 1500.00", Item("select group_concat(concat_ws(' ',trantype,acctcode,dramnt,cramnt) order by dramnt desc separator '|') from gltranlink where vochno=@p0", mdocno))
         Assert.Equal("1000.00 0.00 500.00 0.00 1500.00", Item("select concat_ws(' ',collcash,collcheq,collcard,collonline,tcollamnt) from glmast where vochno='CSL0001'"))
         Assert.Equal("CSL_CASH", Item("select group_concat(trantype) from gltranlink where vochno='CSL0001' and iscancel=1"))
+        Assert.InRange(Date.Parse(Item("select entrdttm from OEMast where docno=@p0", mdocno)), Now.AddMinutes(-2), Now)
         Assert.Empty(SaveNew(f, "100"))
         Assert.Equal(Format(Today, "yyMM") & "00002", f.docno.Text)
     End Sub
