@@ -216,12 +216,12 @@ Partial Public Class OEUpdtCRV
         '            on the form. 
         '=========================================================================
         TabControl1.SelectedTab = TabPage1
-        Dim mshipno As String = ""
+        Dim mdocno As String = ""
         'change the caption and table name according to your need
-        mshipno = HelpShow("find_crv_docno", Me.Name, doctype.Text, "docno", brancode.Text, "")
+        mdocno = HelpShow("find_crv_docno", Me.Name, doctype.Text, "docno", brancode.Text, "")
         ' An empty result means the lookup was cancelled, and the form is left unchanged.
-        If Len(Trim(mshipno)) = 0 Then Exit Sub
-        docno.Text = mshipno
+        If Len(Trim(mdocno)) = 0 Then Exit Sub
+        docno.Text = mdocno
         AddMode = Nothing
         Call InitReco()
     End Sub
