@@ -11,36 +11,36 @@ Partial Public Class OEUpdtCRV
         ' misErrors is reset just above, and each check runs only while it is still zero, so only
         ' the first failing check shows a message.
         If misErrors <= 0 And IsDBNull(docdate.Value) = True Then
-            Dim result = MsgBox("Date not properly entered!", vbOKOnly, "WARNING")
+            MsgBox("Date not properly entered!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
 
         ' A code made only of spaces counts as blank.
         If misErrors <= 0 And Len(Trim(corrcode.Text)) <= 0 Then
-            Dim result = MsgBox("Invalid Party Code, Document cannot be Saved!", vbOKOnly, "WARNING")
+            MsgBox("Invalid Party Code, Document cannot be Saved!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         ' A collection account code is required only when its amount is nonzero. A blank code with
         ' a zero amount passes.
         If misErrors <= 0 And Len(Trim(cashcode.Text)) <= 0 And Val(collcash.Text) <> 0 Then
-            Dim result = MsgBox("Invalid Cash Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
+            MsgBox("Invalid Cash Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(cheqcode.Text)) <= 0 And Val(collcheq.Text) <> 0 Then
-            Dim result = MsgBox("Invalid Cheque Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
+            MsgBox("Invalid Cheque Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(cardcd.Text)) <= 0 And Val(collcard.Text) <> 0 Then
-            Dim result = MsgBox("Invalid Card Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
+            MsgBox("Invalid Card Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(onlinecode.Text)) <= 0 And Val(collonline.Text) <> 0 Then
-            Dim result = MsgBox("Invalid Online Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
+            MsgBox("Invalid Online Collection A/c Code, Document cannot be Saved!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         ' The total must be positive, so a receipt with every amount at zero cannot be saved.
         If misErrors <= 0 And Val(tcollamnt.Text) <= 0 Then
-            Dim result = MsgBox("Invalid Amount Collected, Document cannot be Saved!", vbOKOnly, "WARNING")
+            MsgBox("Invalid Amount Collected, Document cannot be Saved!", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         ' Focus returns to the date whichever check failed.
@@ -53,7 +53,7 @@ Partial Public Class OEUpdtCRV
         ' moving focus.
         Dim mchkdate As Boolean = ChckPerd(docdate.Value)
         If mchkdate = False Then
-            Dim result = MsgBox("Invalid Date", vbOKOnly, "WARNING")
+            MsgBox("Invalid Date", vbOKOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors > 0 Then

@@ -273,7 +273,7 @@ Partial Public Class OEUpdtCRV
             If IsDBNull(sLastDate) Then
             ElseIf Len(Trim(sLastDate)) <= 0 Then
             ElseIf Format(oDate, sDtQuery) <= Trim(sLastDate) Then
-                opt = MsgBox("Cannot delete transactions in Posted Period", MsgBoxStyle.OkOnly, "WARNING")
+                MsgBox("Cannot delete transactions in Posted Period", MsgBoxStyle.OkOnly, "WARNING")
                 misErrors += 1
             End If
             If misErrors > 0 Then
@@ -297,11 +297,11 @@ Partial Public Class OEUpdtCRV
                 If Len(Trim(mErrMessage)) > 0 Then
                     misErrors += 1
                     txtMessage.Text = mErrMessage
-                    opt = MsgBox("Cancellation Failed ...... " & Trim(mErrMessage))
+                    MsgBox("Cancellation Failed ...... " & Trim(mErrMessage))
                     Exit Sub
                 End If
 
-                opt = MsgBox("Document Cancelled Seccessfully!")
+                MsgBox("Document Cancelled Seccessfully!")
                 refdocno.Text = ""
                 ' The screen goes back to browse mode, and InitReco loads the cancelled record again
                 ' by its number.
