@@ -96,7 +96,7 @@ Partial Public Class OEUpdtCRV
         mQuery = mQuery & "and docno='" & Trim(Replace(docno.Text, "'", "''")) & "' "
         ' Add and modify share the same update below. In add mode a row with only the keys and the
         ' entry user is inserted first, so that update has a row to fill.
-        Dim mchkflg As Boolean = check_tranexist(dsnCompType, dsnCompStr, "OEMast" & sYearTag & "", mQuery) 'checks for existence of record
+        Dim mchkflg As Boolean = check_tranexist(dsnCompType, dsnCompStr, "OEMast" & sYearTag, mQuery) 'checks for existence of record
         If mchkflg = True Then   'means programme is running in modify mode
         Else                     ''means programme is running in Add mode
             mQuery = "Insert Into OEMast" & sYearTag & "(brancode,doctype,docno,iscancel,cancuser,cancdttm,entruser,entrdttm) "
@@ -118,7 +118,7 @@ Partial Public Class OEUpdtCRV
             '    now start saving the record
             mQuery = "Update OEMast" & sYearTag & " Set "
             ' Dates are written as yyyy/MM/dd text.
-            mQuery = mQuery & "docdate='" & Format(docdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "docdate='" & Format(docdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "corrcode='" & Replace(corrcode.Text, "'", "''") & "',"
             mQuery = mQuery & "refbrancode=" & Val(brancode.Text) & ","
             mQuery = mQuery & "refdoctype='" & Replace(refdoctype.Text, "'", "''") & "',"
@@ -141,7 +141,7 @@ Partial Public Class OEUpdtCRV
             mQuery = mQuery & "onlinebank='" & Trim(Replace(onlinebank.Text, "'", "")) & "',"
             mQuery = mQuery & "tcollamnt=" & Val(tcollamnt.Text) & ","
             ' Every save stores the same drcrtype and a sign of -1.
-            mQuery = mQuery & "drcrtype='" & "Ç" & "',drcrsign=-1,"
+            mQuery = mQuery & "drcrtype='Ç',drcrsign=-1,"
             ' Saving clears any cancellation, so re-saving a cancelled receipt makes it active
             ' again.
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
