@@ -189,9 +189,9 @@ Partial Public Class OEUpdtCRV
             MsgBox("Saving Failed ...... " & Trim(mErrMessage))
             Exit Sub
         Else
-            ' The mode and the record pointer are cleared before the form is redrawn.
+            ' The form returns to browse mode on the saved record before it is redrawn.
             mCurrDate = docdate.Value
-            AddMode = Nothing
+            AddMode = VariantType.Empty
             CurRec = vbNull
             Call RefrForm()
             Call ActiForm()
@@ -202,10 +202,10 @@ Partial Public Class OEUpdtCRV
         '   purpose: to reverse back the changes in the data which is displayed 
         '            on the form. 
         '=========================================================================
-        CurRec = Nothing
+        CurRec = VariantType.Empty
         ' Clearing the mode before reloading returns the form to browse state with the stored
         ' values.
-        AddMode = Nothing
+        AddMode = VariantType.Empty
         Call InitReco() 'display the original data back
     End Sub
     Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFind.Click
@@ -222,7 +222,7 @@ Partial Public Class OEUpdtCRV
         ' An empty result means the lookup was cancelled, and the form is left unchanged.
         If Len(Trim(mdocno)) = 0 Then Exit Sub
         docno.Text = mdocno
-        AddMode = Nothing
+        AddMode = VariantType.Empty
         Call InitReco()
     End Sub
     Private Sub h_corrcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_corrcode.Click
